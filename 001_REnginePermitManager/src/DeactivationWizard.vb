@@ -107,7 +107,7 @@ Public Class DeactivationWizard
                 clbPackList.SelectedIndex = 0
             End If
             ' F1 and the Help button both open HELP_PAGE from this file.
-            Me.hlpEditor.HelpNamespace = LicenseUtils.GetBelrivoPath & Utils.GetString("Help_File")
+            Me.hlpEditor.HelpNamespace = LicenseUtils.GetRaptivityPath & Utils.GetString("Help_File")
         Catch ex As Exception
             Utils.LogException(ex, "DeactivationWizard.DeactivationWizard_Load")
         End Try

@@ -79,7 +79,7 @@ Public Class Utils
         End Try
     End Function
 
-    Public Shared Function RandomString(ByVal size As Integer, ByVal lowerCase As Boolean) As String
+    Public Shared Function RandomString(ByVal size As Integer, Optional ByVal lowerCase As Boolean = False) As String
         Dim builder As New System.Text.StringBuilder()
         Dim ch As Char
         Dim liCount As Integer
@@ -360,7 +360,7 @@ Public Class Utils
                                   ByVal SourcePath As String, _
                                   ByRef srcPath As String) _
                            As Boolean
-        Dim Crc32 As New ICSharpCode.SharpZipLib.Checksums.Crc32
+        Dim Crc32 As New ICSharpCode.SharpZipLib.Checksum.Crc32
         Try
             Dim SrcDirStruct As System.IO.DirectoryInfo
             Dim DirectoryPath As String
