@@ -55,6 +55,7 @@ Public Class PermitManagerTests
     <Fact>
     Public Sub LicenceFileIsReadAndAPendingRequestWrittenBack()
         Dim lobjLicense As License = OpenInstall("Trial.lic")
+        ' Writes out a change that an earlier test left marked, so that the flag starts cleared.
         lobjLicense.ReloadLicenceData()
         Assert.Equal("trial", lobjLicense.Mode)
         Assert.False(lobjLicense.CheckLicenseMode(License.Licensetype.CORPORATE))

@@ -22,7 +22,7 @@ Module TestInstall
         File.WriteAllText(Path.Combine(lsFolder, "SampleApp.ini"), lsINI)
         File.Copy(Path.Combine(TestsFolder, "REngineStringsManager.dll"), Path.Combine(lsFolder, "REngineStringsManager.dll"))
         Environment.CurrentDirectory = lsFolder
-        Return New License("SampleApp.ini", "SampleApp/" & prmsLicenceFile, "SampleApp/Session.xml")
+        Return ReopenInstall(prmsLicenceFile)
     End Function
 
     ''' <summary>
@@ -51,7 +51,8 @@ End Module
 
 ''' <summary>
 ''' Answers every message box that opens while it lives, with the button whose caption is Answer
-''' (else the first), and keeps each box's text. It runs inside the message box's own modal loop.
+''' (else the first), and keeps each box's text (Mono's MessageBoxForm holds it in msgbox_text). It
+''' runs inside the message box's own modal loop.
 ''' </summary>
 Public Class MsgBoxAnswerer
     Implements IDisposable

@@ -20,10 +20,9 @@ Namespace RGACHelper
         ''' </summary>
         Public Shared Function InstallAssembly(ByVal prmsAssemblyPath As String, ByVal prmsScheme As String, ByVal prmsId As String, ByVal prmsDescription As String, ByVal prmbForce As Boolean) As Boolean
             Dim lobjName As AssemblyName = AssemblyName.GetAssemblyName(prmsAssemblyPath)
+            Dim lbytToken As Byte() = lobjName.GetPublicKeyToken()
             Dim lsToken As String = "null"
-            If lobjName.GetPublicKeyToken() IsNot Nothing AndAlso lobjName.GetPublicKeyToken().Length > 0 Then
-                lsToken = BitConverter.ToString(lobjName.GetPublicKeyToken()).Replace("-", "").ToLower()
-            End If
+            If lbytToken IsNot Nothing AndAlso lbytToken.Length > 0 Then lsToken = BitConverter.ToString(lbytToken).Replace("-", "").ToLower()
             Dim lsFolder As String = Path.Combine(CacheFolder, lobjName.Name, lobjName.Version.ToString() & "__" & lsToken)
             Dim lsTarget As String = Path.Combine(lsFolder, Path.GetFileName(prmsAssemblyPath))
             If File.Exists(lsTarget) AndAlso Not prmbForce Then Return True
