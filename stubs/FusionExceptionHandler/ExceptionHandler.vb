@@ -3,7 +3,7 @@
 ' in the log folder REngineLogs under the user's local application data folder
 ' (~/.local/share/REngineLogs under Mono).
 Public Class ExceptionHandler
-    Public Shared ReadOnly LogFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "REngineLogs")
+    Private Shared ReadOnly LogFolder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "REngineLogs")
 
     Public Sub LogException(ByVal prmException As Exception, ByVal prmsLogFileName As String, ByVal prmsSource As String, ByVal prmsExtra As String)
         IO.Directory.CreateDirectory(LogFolder)
