@@ -216,6 +216,20 @@ Public Class PermitManagerTests
     End Sub
 
     <Fact>
+    Public Sub DeactivationAsksOnceWhenEscapeIsPressed()
+        ' The installer's uninstall starts the wizard at the serial key step.
+        OpenInstall("Trial.lic").InInstallshieldFlag = True
+        Using lobjAnswerer As New MsgBoxAnswerer("No"), lobjWizard As New DeactivationWizard
+            lobjWizard.Show()
+            PressKey(lobjWizard, Keys.Escape)
+            Assert.Equal({"No pack has been deactivated. Do you want to leave the deactivation wizard?"}, lobjAnswerer.Messages)
+            Assert.True(lobjWizard.Visible)
+            lobjAnswerer.Answer = "Yes"
+            lobjWizard.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NoticeTellsOfTheExpiredEvaluationAndOfABlockedKey()
         Dim lobjLicense As License = OpenInstall("Trial.lic")
         Using lobjNotice As New frmLicenseNotification

@@ -47,6 +47,18 @@ Module TestInstall
         Find(Of Button)(prmForm, prmsButton).PerformClick()
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' Posts a key press to the focused control as Mono's keyboard driver does, so that it goes
+    ''' through the form's key preview and dialog keys as a typed key would.
+    ''' </summary>
+    Public Sub PressKey(ByVal prmForm As Form, ByVal prmKey As Keys)
+        Dim lobjXplatUI As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim lobjMsg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim lobjPostMessage As MethodInfo = lobjXplatUI.GetMethod("PostMessage", BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(IntPtr), lobjMsg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        lobjPostMessage.Invoke(Nothing, {prmForm.ActiveControl.Handle, [Enum].ToObject(lobjMsg, &H100), New IntPtr(prmKey), New IntPtr(1)})
+        Application.DoEvents()
+    End Sub
 End Module
 
 ''' <summary>

@@ -311,11 +311,13 @@ Public Class ActivationWizard
             Try
                 ' The text of processor 0's Identifier value decides the architecture line. If the
                 ' key or value is missing, the exception is swallowed and that line is left out.
-                If Registry.LocalMachine.OpenSubKey("Hardware\Description\System\CentralProcessor\0").GetValue("Identifier").ToString.Contains("x86") Then
-                    str += "%0AOS Architecture: 32 bit Machine" + "%0A" + "%0A"
-                Else
-                    str += "%0AOS Architecture: 64 bit Machine" + "%0A" + "%0A"
-                End If
+                Using processorKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Hardware\Description\System\CentralProcessor\0")
+                    If processorKey.GetValue("Identifier").ToString.Contains("x86") Then
+                        str += "%0AOS Architecture: 32 bit Machine" + "%0A" + "%0A"
+                    Else
+                        str += "%0AOS Architecture: 64 bit Machine" + "%0A" + "%0A"
+                    End If
+                End Using
             Catch ex As Exception
             End Try
             Try
@@ -370,7 +372,7 @@ Public Class ActivationWizard
             If ((gFormController IsNot Nothing) AndAlso (Not lbExitButton)) Then
                 If gFormController.CurrentFrame = ActivationWizardHandler.Frame.Finish Then
                     lbExitButton = True
-                    Me.Close()
+                    e.Cancel = False
                 Else
                     If MsgBox(GetString("NO_PACK_ACTIVATED"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, GetString(1026)) = MsgBoxResult.Yes Then
                         If (gFormController.CurrentFrame() = ActivationWizardHandler.Frame.SerialKey) AndAlso (_licenseObj.ActionPending = "Activation") Then
@@ -378,7 +380,7 @@ Public Class ActivationWizard
                             _licenseObj.ActionPending = "NA"
                         End If
                         lbExitButton = True
-                        Me.Close()
+                        e.Cancel = False
                     Else
                         Me.DialogResult = Windows.Forms.DialogResult.None
                         ' Cancelling here is what keeps the form open. Resetting DialogResult
@@ -513,7 +515,7 @@ Public Class ActivationWizard
             ' The match is by window title alone, so any top-level window titled exactly "Help"
             ' receives the message.
             HelpHandle = FindWindow(vbNullString, "Help")
-            SendMessage(HelpHandle, 2, IntPtr.Zero, IntPtr.Zero) 'close help
+            SendMessage(HelpHandle, &H10, IntPtr.Zero, IntPtr.Zero) 'close help (WM_CLOSE)
         Catch ex As Exception
             LogException(ex, "ActivationWizard.showHideHelp")
         End Try
@@ -558,7 +560,7 @@ Public Class ActivationWizard
             ' first paint.
             btnBack2.Text = String.Empty
             ' The caption is fixed here and does not follow btn.Text.
-            e.Graphics.DrawString("Back", btn.Font, br, e.ClipRectangle, sf)
+            e.Graphics.DrawString("Back", btn.Font, br, btn.ClientRectangle, sf)
             br.Dispose()
             sf.Dispose()
         Catch ex As Exception
@@ -594,7 +596,7 @@ Public Class ActivationWizard
             ' Same as the Back button: the "&Next" access key is lost once painted, and "Next" is
             ' drawn in ForeColor.
             btnNext2.Text = String.Empty
-            e.Graphics.DrawString("Next", btn.Font, br, e.ClipRectangle, sf)
+            e.Graphics.DrawString("Next", btn.Font, br, btn.ClientRectangle, sf)
             br.Dispose()
             sf.Dispose()
         Catch ex As Exception

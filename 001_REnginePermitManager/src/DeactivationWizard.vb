@@ -99,8 +99,8 @@ Public Class DeactivationWizard
             ' Initialise globals
             Me.gFormController = New DeactivationWizardHandler(Me)
             ' Attached here rather than by Handles, so F1 help only works once Load has reached
-            ' this line. DeactivationWizard_KeyDown also receives the same key events; KeyPreview
-            ' lets the form see keys from child controls.
+            ' this line. DeactivationWizard_KeyDown receives the same key events first and marks
+            ' Escape handled; KeyPreview lets the form see keys from child controls.
             AddHandler Me.KeyDown, AddressOf ActivationWizard_KeyDown
             ' An empty pack list leaves nothing selected.
             If clbPackList.Items.Count <> 0 Then
@@ -246,12 +246,13 @@ Public Class DeactivationWizard
             Try
                 ' Only the first processor's identifier is checked. Any failure, including a
                 ' missing key, is swallowed and the architecture line is left out.
-                Dim nRegistryKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Hardware\Description\System\CentralProcessor\0")
-                If nRegistryKey.GetValue("Identifier").ToString().Contains("x86") = True Then
-                    strBodymsg &= "%0AOS Architecture: 32 bit Machine%0A%0A"
-                Else
-                    strBodymsg &= "%0AOS Architecture: 64 bit Machine%0A%0A"
-                End If
+                Using nRegistryKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Hardware\Description\System\CentralProcessor\0")
+                    If nRegistryKey.GetValue("Identifier").ToString().Contains("x86") = True Then
+                        strBodymsg &= "%0AOS Architecture: 32 bit Machine%0A%0A"
+                    Else
+                        strBodymsg &= "%0AOS Architecture: 64 bit Machine%0A%0A"
+                    End If
+                End Using
 
             Catch ex As Exception
             End Try
@@ -277,7 +278,7 @@ Public Class DeactivationWizard
                 Me.hlpEditor.SetHelpKeyword(Me, HELP_PAGE)
                 Help.ShowHelp(Me, Me.hlpEditor.HelpNamespace, HelpNavigator.Topic, HELP_PAGE)
             End If
-            If e.KeyCode = Keys.Escape Then
+            If e.KeyCode = Keys.Escape AndAlso Not e.Handled Then
                 btnExit2_Click(sender, e)
             End If
         Catch ex As Exception
@@ -328,7 +329,7 @@ Public Class DeactivationWizard
                 If Me.gFormController IsNot Nothing AndAlso Not Me.lbExitButton Then
                     If Me.gFormController.CurrentFrame = DeactivationWizardHandler.Frame.Finish Then
                         Me.lbExitButton = True
-                        Me.Close()
+                        e.Cancel = False
                     Else
                         If MsgBox(Utils.GetString("NO_PACK_DEACTIVATED"), 36, Utils.GetString(1026)) = MsgBoxResult.Yes Then
                             If Me.gFormController.CurrentFrame = DeactivationWizardHandler.Frame.ReqResponseHandler Then
@@ -338,7 +339,7 @@ Public Class DeactivationWizard
                                 End If
                             End If
                             Me.lbExitButton = True
-                            Me.Close()
+                            e.Cancel = False
                         Else
                             Me.DialogResult = Windows.Forms.DialogResult.None
                             ' Cancelling the event is what keeps the form open on No; DialogResult
@@ -399,9 +400,9 @@ Public Class DeactivationWizard
             Dim myWndHelpHandle As New IntPtr(0)
             Dim ZeroPtr As New IntPtr(0)
             ' FindWindow with no class name matches the first top-level window whose title is
-            ' exactly "Help", whichever process owns it. &H2 is WM_DESTROY.
+            ' exactly "Help", whichever process owns it. &H10 is WM_CLOSE.
             myWndHelpHandle = FindWindow(Nothing, "Help")
-            SendMessage(myWndHelpHandle, &H2, ZeroPtr, ZeroPtr) ' WM_DESTROY
+            SendMessage(myWndHelpHandle, &H10, ZeroPtr, ZeroPtr) ' WM_CLOSE
         Catch ex As Exception
             Utils.LogException(ex, "DeactivationWizard.showHideHelp")
         End Try
@@ -456,7 +457,7 @@ Public Class DeactivationWizard
             Me.btnBack2.Text = String.Empty
             ' The caption is drawn with ForeColor, so it stays white when disabled instead of
             ' using the system grey.
-            e.Graphics.DrawString("Back", senderButton.Font, senderButtonBrush, e.ClipRectangle, senderButtonStringFormat)
+            e.Graphics.DrawString("Back", senderButton.Font, senderButtonBrush, senderButton.ClientRectangle, senderButtonStringFormat)
             senderButtonBrush.Dispose()
             senderButtonStringFormat.Dispose()
         Catch ex As Exception
@@ -493,7 +494,7 @@ Public Class DeactivationWizard
             ' Same handling as btnBack2_Paint: the caption is drawn by hand in ForeColor and the
             ' Text stays empty.
             Me.btnNext2.Text = String.Empty
-            e.Graphics.DrawString("Next", senderButton.Font, senderButtonBrush, e.ClipRectangle, senderButtonStringFormat)
+            e.Graphics.DrawString("Next", senderButton.Font, senderButtonBrush, senderButton.ClientRectangle, senderButtonStringFormat)
             senderButtonBrush.Dispose()
             senderButtonStringFormat.Dispose()
         Catch ex As Exception
@@ -526,6 +527,7 @@ Public Class DeactivationWizard
         Try
             If e.KeyCode = Keys.Escape Then
                 btnExit2_Click(sender, e)
+                e.Handled = True
             End If
         Catch ex As Exception
             Utils.LogException(ex, "DeactivationWizard.DeactivationWizard_KeyDown")

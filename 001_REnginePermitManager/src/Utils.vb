@@ -140,7 +140,7 @@ Public Class Utils
             Dim RaptivityVersionSplits() As String = RaptivityVersionString.Split(".")
             Dim RaptivityVersionFinal As String = RaptivityVersionSplits(0) & "." & RaptivityVersionSplits(1)
 
-            If RaptivityVersionFinal >= "7.7" Then
+            If New Version(RaptivityVersionFinal) >= New Version(7, 7) Then
                 Strxml = LicenseUtils.GetRaptivityPath() & "//NewPackInfo.xml"
             Else
                 Strxml = LicenseUtils.LicenceObj.INIManager.PackInfoXmlPath
@@ -151,9 +151,9 @@ Public Class Utils
             Dim root As XmlNodeList = doc.DocumentElement.SelectNodes("//PackInfo")
 
             Dim root1 As XmlNode = root.Item(0)
-            Dim PackNames(root1.ChildNodes.Count - 1) As String
+            Dim PackNames(If(root1 Is Nothing, 0, root1.ChildNodes.Count) - 1) As String
 
-            If root IsNot Nothing Then
+            If root1 IsNot Nothing Then
                 For i = 0 To root1.ChildNodes.Count - 1
                     PackNames(i) = root1.ChildNodes.Item(i).Attributes("name").Value
 
@@ -179,9 +179,9 @@ Public Class Utils
             doc.Load(Strxml)
             Dim root As XmlNodeList = doc.DocumentElement.SelectNodes("//Versions")
             Dim root1 As XmlNode = root.Item(0)
-            Dim PackVersion(root1.ChildNodes.Count - 1) As Double
+            Dim PackVersion(If(root1 Is Nothing, 0, root1.ChildNodes.Count) - 1) As Double
 
-            If root IsNot Nothing Then
+            If root1 IsNot Nothing Then
                 For i = 0 To root1.ChildNodes.Count - 1
                     PackVersion(i) = root1.ChildNodes.Item(i).Attributes("name").Value
 
@@ -346,13 +346,14 @@ Public Class Utils
             srcPath = LicenseUtils.LicenceObj.LogFilePath
 
             Dim ZipOutputStreamObj As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(System.IO.File.Create(ZipDirPath))
-            ZipDir(ZipOutputStreamObj, srcPath, srcPath)
+            AddLogFilesToZip = ZipDir(ZipOutputStreamObj, srcPath, srcPath)
 
             ZipOutputStreamObj.Finish()
             ZipOutputStreamObj.Close()
 
         Catch ex As Exception
             LogException(ex, "Utils.AddLogFilesToZip")
+            AddLogFilesToZip = False
 
         End Try
     End Function
