@@ -54,7 +54,7 @@ Public Class ActivationWizardHandler
                     _ActivationForm = prmObjFrm
                     ShowFrame(Frame.SerialKey)
                 Else
-                    If (MsgBox(Utils.GetString("WARNING_ACT"), 36, Utils.GetString(1026)) = MsgBoxResult.Yes) Then
+                    If (MsgBox(Utils.GetString("WARNING_ACT"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Utils.GetString(1026)) = MsgBoxResult.Yes) Then
                         _CurrentFrame = Frame.ReqResponseHandler
                         _ActivationForm = prmObjFrm
                         ShowFrame(Frame.ReqResponseHandler)

@@ -155,7 +155,7 @@ Public Class DeactivationWizard
                 Else
                     '' Else, user had not registered. Give a warning, If it
                     '' was warranted
-                    If MsgBox(Utils.GetString("NO_DEACTIVATION_COMPLETED"), 36, Utils.GetString(1026)) = MsgBoxResult.Yes Then
+                    If MsgBox(Utils.GetString("NO_DEACTIVATION_COMPLETED"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Utils.GetString(1026)) = MsgBoxResult.Yes Then
                         ' A deactivation request is discarded only when the user leaves from the
                         ' request/response step; from any earlier step nothing has been requested
                         ' yet.
@@ -273,7 +273,7 @@ Public Class DeactivationWizard
 
     Private Sub ActivationWizard_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Try
-            If e.KeyValue = CInt(Keys.F1) Then
+            If e.KeyValue = Keys.F1 Then
                 Me.hlpEditor.SetShowHelp(Me, True)
                 Me.hlpEditor.SetHelpKeyword(Me, HELP_PAGE)
                 Help.ShowHelp(Me, Me.hlpEditor.HelpNamespace, HelpNavigator.Topic, HELP_PAGE)
@@ -300,7 +300,7 @@ Public Class DeactivationWizard
     Private Sub txtSerialkey_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSerialkey.KeyUp
         Try
             ' Enter in the serial key box advances the wizard the same way the Next button does.
-            If e.KeyValue = CInt(13) Then
+            If e.KeyValue = Keys.Enter Then
                 Me.gFormController.NavigateToNextFrame()
                 Me.btnNext2.Enabled = gFormController.IsNextButtonEnabled()
                 Me.btnBack2.Enabled = gFormController.IsPreviousButtonEnabled()
@@ -331,7 +331,7 @@ Public Class DeactivationWizard
                         Me.lbExitButton = True
                         e.Cancel = False
                     Else
-                        If MsgBox(Utils.GetString("NO_PACK_DEACTIVATED"), 36, Utils.GetString(1026)) = MsgBoxResult.Yes Then
+                        If MsgBox(Utils.GetString("NO_PACK_DEACTIVATED"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Utils.GetString(1026)) = MsgBoxResult.Yes Then
                             If Me.gFormController.CurrentFrame = DeactivationWizardHandler.Frame.ReqResponseHandler Then
                                 If _licenseObj.ActionPending = "Deactivation" Then
                                     _licenseObj.RequestCode = "NA"

@@ -190,7 +190,7 @@ Public Class DeactivationWizardHandler
                     ' With nothing to deactivate the form is closed. Exit Select skips the panel,
                     ' but _CurrentFrame and the step label are still updated below.
                     If _ActivationForm.clbPackList.Items.Count = 0 Then
-                        MsgBox(Utils.GetString("ALL_PACKS_DEACTIVATED"), 64, Utils.GetString(1026))
+                        MsgBox(Utils.GetString("ALL_PACKS_DEACTIVATED"), MsgBoxStyle.Information, Utils.GetString(1026))
                         _ActivationForm.Close()
                         Exit Select
                     End If
@@ -434,7 +434,7 @@ Public Class DeactivationWizardHandler
                     Next
 
                     If lvar_bAllPacksNotSelected = True Then
-                        MsgBox(Utils.GetString("SELECT_PACKS_TO_DEACTIVATE"), 64, Utils.GetString(1026))
+                        MsgBox(Utils.GetString("SELECT_PACKS_TO_DEACTIVATE"), MsgBoxStyle.Information, Utils.GetString(1026))
                         ShowFrame(Frame.PackSelection)
                     Else
                         If _licenseObj.CheckLicenseMode(REnginePermitManager.License.Licensetype.CORPORATE) Then
@@ -469,13 +469,13 @@ Public Class DeactivationWizardHandler
                         End If
                         _licenseObj.ReloadLicenceData()
                     Else
-                        MsgBox(Utils.GetString("warningRes"), 64, Utils.GetString(1026))
+                        MsgBox(Utils.GetString("warningRes"), MsgBoxStyle.Information, Utils.GetString(1026))
 
                     End If
                     Return True
                 Case Frame.SerialKey
                     If _ActivationForm.txtSerialkey.Text.Length < 1 Then
-                        MsgBox(Utils.GetString("warningSerial"), 64, Utils.GetString(1026))
+                        MsgBox(Utils.GetString("warningSerial"), MsgBoxStyle.Information, Utils.GetString(1026))
                         ShowFrame(Frame.SerialKey)
                     Else
                         If _ActivationForm.rbOnline.Checked = True Then
@@ -505,12 +505,12 @@ Public Class DeactivationWizardHandler
                                             ' Clears the response IsOnlineActivated wrote, so a
                                             ' rejected one is not left on screen.
                                             _ActivationForm.tbResponse.Text = ""
-                                            MsgBox(Utils.GetString("warningRes"), 64, Utils.GetString(1026))
+                                            MsgBox(Utils.GetString("warningRes"), MsgBoxStyle.Information, Utils.GetString(1026))
                                         End If
                                         _ActivationForm.Cursor = Cursors.Default
                                     End If
                                 Else
-                                    MsgBox(Utils.GetString(1002), 64, Utils.GetString(1026))
+                                    MsgBox(Utils.GetString(1002), MsgBoxStyle.Information, Utils.GetString(1026))
 
                                 End If
                             Else
@@ -525,7 +525,7 @@ Public Class DeactivationWizardHandler
                                         _licenseObj.ReloadLicenceData()
                                     Else
                                         _ActivationForm.tbResponse.Text = ""
-                                        MsgBox(Utils.GetString("warningRes"), 64, Utils.GetString(1026))
+                                        MsgBox(Utils.GetString("warningRes"), MsgBoxStyle.Information, Utils.GetString(1026))
                                     End If
                                     _ActivationForm.Cursor = Cursors.Default
                                 End If
@@ -548,7 +548,7 @@ Public Class DeactivationWizardHandler
                                     GenerateRequestCode()
                                     ShowFrame(Frame.ReqResponseHandler)
                                 Else
-                                    MsgBox(Utils.GetString(1002), 64, Utils.GetString(1026))
+                                    MsgBox(Utils.GetString(1002), MsgBoxStyle.Information, Utils.GetString(1026))
                                 End If
                             Else
                                 GenerateRequestCode()
@@ -611,7 +611,7 @@ Public Class DeactivationWizardHandler
             If (count > 10) Then
                 IsOnlineActivated = True
             ElseIf count = 4 Then
-                MsgBox(Utils.GetString(lvarResponseString), 64, Utils.GetString(1026))
+                MsgBox(Utils.GetString(lvarResponseString), MsgBoxStyle.Information, Utils.GetString(1026))
                 _ActivationForm.tbResponse.Text = ""
                 ' Only a pending Activation is cleared. A pending Deactivation request stays
                 ' stored so the wizard can resume it later.
@@ -621,7 +621,7 @@ Public Class DeactivationWizardHandler
                 End If
                 IsOnlineActivated = False
             Else
-                MsgBox(Utils.GetString("INVALID_KEY"), 64, Utils.GetString(1026))
+                MsgBox(Utils.GetString("INVALID_KEY"), MsgBoxStyle.Information, Utils.GetString(1026))
                 _ActivationForm.tbResponse.Text = ""
                 If _licenseObj.ActionPending = "Activation" Then
                     _licenseObj.RequestCode = "NA"
