@@ -431,7 +431,6 @@ Public Class ActivationWizard
     End Sub
 
     Private Sub clbPackList_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles clbPackList.LostFocus
-        Dim i As Integer = 0
         Dim iCorePackIndex As Integer
         Dim sCorepackName As String
         Try
@@ -463,8 +462,7 @@ Public Class ActivationWizard
         Dim i As Integer
         Try
 
-            Dim mIndex As Integer = 0
-            For i = mIndex To clbPackList.Items.Count - 1
+            For i = 0 To clbPackList.Items.Count - 1
                 If clbPackList.Items(i) = "Raptivity Software (Required) with included Essential Pack" Then
                     GetCorePackIndex = i
                     Exit For
@@ -511,7 +509,6 @@ Public Class ActivationWizard
         Try
             'find help window
             Dim HelpHandle As New IntPtr(0)
-            Dim Parent As New IntPtr(0)
             ' The match is by window title alone, so any top-level window titled exactly "Help"
             ' receives the message.
             HelpHandle = FindWindow(vbNullString, "Help")

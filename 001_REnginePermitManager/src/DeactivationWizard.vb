@@ -448,7 +448,7 @@ Public Class DeactivationWizard
 
         Try
             Dim senderButton As Button = CType(sender, Button)
-            Dim senderButtonBrush As New SolidBrush(CType(senderButton.ForeColor, Color))
+            Dim senderButtonBrush As New SolidBrush(senderButton.ForeColor)
             Dim senderButtonStringFormat As New StringFormat()
             senderButtonStringFormat.Alignment = StringAlignment.Center
             senderButtonStringFormat.LineAlignment = StringAlignment.Center
@@ -487,7 +487,7 @@ Public Class DeactivationWizard
     Private Sub btnNext2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles btnNext2.Paint
         Try
             Dim senderButton As Button = CType(sender, Button)
-            Dim senderButtonBrush As New SolidBrush(CType(senderButton.ForeColor, Color))
+            Dim senderButtonBrush As New SolidBrush(senderButton.ForeColor)
             Dim senderButtonStringFormat As New StringFormat()
             senderButtonStringFormat.Alignment = StringAlignment.Center
             senderButtonStringFormat.LineAlignment = StringAlignment.Center

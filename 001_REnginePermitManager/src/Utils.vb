@@ -200,10 +200,7 @@ Public Class Utils
             If _ResourceManagerObject Is Nothing Then
                 _ResourceManagerObject = GetResourceManager()
             End If
-            Dim llString As String
-
-            llString = _ResourceManagerObject.GetString(pId)
-            Return llString
+            Return _ResourceManagerObject.GetString(pId)
         Catch ex As Exception
             LogException(ex, "Utils.GetString")
             Return ""
@@ -324,18 +321,16 @@ Public Class Utils
     End Function
     Private Shared Function [GetResourceManager]() As System.Resources.ResourceManager
 
-        Dim resMgr As System.Resources.ResourceManager
-        Dim bTmp As Reflection.Assembly
+        Dim objAssembly As Reflection.Assembly
         Dim sBaseName As String = Nothing
         Dim sAssemblyPath As String = Nothing
         If _ResourceManagerObject Is Nothing Then
             sAssemblyPath = System.IO.Path.GetDirectoryName(LicenseUtils.LicenceObj.INIManager.ApplicationInstallPath) & "\REngineStringsManager.dll"
-            bTmp = System.Reflection.Assembly.LoadFrom(sAssemblyPath)
+            objAssembly = System.Reflection.Assembly.LoadFrom(sAssemblyPath)
             sBaseName = "REngineStringsManager.LicenseResource"
-            _ResourceManagerObject = New System.Resources.ResourceManager(sBaseName, bTmp)
+            _ResourceManagerObject = New System.Resources.ResourceManager(sBaseName, objAssembly)
         End If
-        resMgr = _ResourceManagerObject
-        Return resMgr
+        Return _ResourceManagerObject
 
     End Function
     Public Shared Function AddLogFilesToZip() As Boolean

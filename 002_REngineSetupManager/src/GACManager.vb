@@ -80,15 +80,15 @@ Public Class GacManager
                 For Each lXmlNode In lXmlNodeList
                     lObjGACFile = New GACFile()
                     lXmlNodes = CType(lXmlNode, XmlElement)
-                    lObjGACFile.Assembly = CType(getAttributeValue(lXmlNodes, "AssemblyName"), String)
-                    lObjGACFile.Version = CType(getAttributeValue(lXmlNodes, "Version"), String)
-                    lObjGACFile.Locale = CType(getAttributeValue(lXmlNodes, "Locale"), String)
-                    lObjGACFile.Publickeytoken = CType(getAttributeValue(lXmlNodes, "PublicKeyToken"), String)
-                    lObjGACFile.Architecture = CType(getAttributeValue(lXmlNodes, "ProcessorArchitecture"), String)
+                    lObjGACFile.Assembly = getAttributeValue(lXmlNodes, "AssemblyName")
+                    lObjGACFile.Version = getAttributeValue(lXmlNodes, "Version")
+                    lObjGACFile.Locale = getAttributeValue(lXmlNodes, "Locale")
+                    lObjGACFile.Publickeytoken = getAttributeValue(lXmlNodes, "PublicKeyToken")
+                    lObjGACFile.Architecture = getAttributeValue(lXmlNodes, "ProcessorArchitecture")
                     ' TryParse sets forceInstall to False on failure. A missing ("NA") or
                     ' malformed value therefore means no forced install, and no value carries over
                     ' from the previous entry.
-                    parseResult = Boolean.TryParse(CType(getAttributeValue(lXmlNodes, "ForceInstall"), String), forceInstall)
+                    parseResult = Boolean.TryParse(getAttributeValue(lXmlNodes, "ForceInstall"), forceInstall)
                     lObjGACFile.ForceInstall = forceInstall
                     lObjGACFile.GACStatus = InstallStatus.Unknown
                     lObjGACFileList.Add(lObjGACFile)
@@ -121,7 +121,7 @@ Public Class GacManager
                     Try
                         ' UninstallAssembly is called with the same scheme and application name;
                         ' keep the two in step.
-                        lbGACInstallResult = GACHelper.InstallAssembly(lsAssemblyPath.ToString(), "OPAQUE", lsAppName, lsAppName, lObjGACFile.ForceInstall)
+                        lbGACInstallResult = GACHelper.InstallAssembly(lsAssemblyPath, "OPAQUE", lsAppName, lsAppName, lObjGACFile.ForceInstall)
                         If lbGACInstallResult Then
                             lObjGACFile.GACStatus = InstallStatus.Installed
                         Else

@@ -77,10 +77,10 @@ Public Class ServerSettings
 
                 lsXpath = "//" & "ServerSettings"
 
-                _lsIpAddress = CType(ParseNode(lObjxmlDoc, lsXpath, "BelrivoServerIP"), String)
+                _lsIpAddress = ParseNode(lObjxmlDoc, lsXpath, "BelrivoServerIP")
                 ' A missing RemoteServer node yields "NA", which Boolean.Parse rejects. The method
                 ' then returns False, but the address above has already been replaced.
-                _lbIsRemote = Boolean.Parse(CType(ParseNode(lObjxmlDoc, lsXpath, "RemoteServer"), String))
+                _lbIsRemote = Boolean.Parse(ParseNode(lObjxmlDoc, lsXpath, "RemoteServer"))
 
                 ParseServerXML = True
 
