@@ -286,36 +286,36 @@ Public Class ActivationWizard
         Try
             ' The essential pack's version is reported as the product version.
             Dim EssentialPackIndex As Integer = _licenseObj.GetEssentialPackIndex()
-            Dim str As String = String.Empty
+            Dim strBody As String = String.Empty
             Dim strsubject As String = String.Empty
             Dim strMailTo As String = "support@vendor.example"
-            Dim str2 As String = String.Empty
-            Dim str3 As String = String.Empty
+            Dim strContactUrl As String = String.Empty
+            Dim strProgramFiles As String = String.Empty
             strsubject = "A Query to Raptivity Support"
 
 
-            str = "Hello Support," + "%0A" + "%0A" + "I have a query/issue with Raptivity as mentioned below:" + "%0A" + "%0A"
-            str += "................................................................................" + "%0A" + "%0A" + "%0A"
-            str += ".................PLEASE DO NOT DELETE THIS INFORMATION. WE WILL BE USING IT TO SERVE YOU BETTER.........................."
+            strBody = "Hello Support," + "%0A" + "%0A" + "I have a query/issue with Raptivity as mentioned below:" + "%0A" + "%0A"
+            strBody += "................................................................................" + "%0A" + "%0A" + "%0A"
+            strBody += ".................PLEASE DO NOT DELETE THIS INFORMATION. WE WILL BE USING IT TO SERVE YOU BETTER.........................."
 
-            str += "%0A" + "%0A" + "Serial Key: " + _licenseObj.SerialKey
-            str += "%0A" + "Raptivity version : " + _licenseObj.PackList(EssentialPackIndex).PackVersion
-            str += "%0A" + "%0A" + "Packs Installed: "
+            strBody += "%0A" + "%0A" + "Serial Key: " + _licenseObj.SerialKey
+            strBody += "%0A" + "Raptivity version : " + _licenseObj.PackList(EssentialPackIndex).PackVersion
+            strBody += "%0A" + "%0A" + "Packs Installed: "
             For i As Integer = 0 To _licenseObj.PackList.Count - 1
                 ' Packs are numbered from 1. For example, the first line reads "1. name  V: x
                 ' Activated:  True".
-                str += "%0A" + CStr(i + 1) + ". " + _licenseObj.PackList(i).PackName + "  " + "V: " + _licenseObj.PackList(i).PackVersion + "  Activated:  " + CStr(_licenseObj.PackList(i).Activated)
+                strBody += "%0A" + CStr(i + 1) + ". " + _licenseObj.PackList(i).PackName + "  " + "V: " + _licenseObj.PackList(i).PackVersion + "  Activated:  " + CStr(_licenseObj.PackList(i).Activated)
             Next
-            str += "%0A" + "%0A" + "Operating System : "
-            str += "%0A" + "OS FullName: " + My.Computer.Info.OSFullName
+            strBody += "%0A" + "%0A" + "Operating System : "
+            strBody += "%0A" + "OS FullName: " + My.Computer.Info.OSFullName
             Try
                 ' The text of processor 0's Identifier value decides the architecture line. If the
                 ' key or value is missing, the exception is swallowed and that line is left out.
                 Using processorKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Hardware\Description\System\CentralProcessor\0")
                     If processorKey.GetValue("Identifier").ToString.Contains("x86") Then
-                        str += "%0AOS Architecture: 32 bit Machine" + "%0A" + "%0A"
+                        strBody += "%0AOS Architecture: 32 bit Machine" + "%0A" + "%0A"
                     Else
-                        str += "%0AOS Architecture: 64 bit Machine" + "%0A" + "%0A"
+                        strBody += "%0AOS Architecture: 64 bit Machine" + "%0A" + "%0A"
                     End If
                 End Using
             Catch ex As Exception
@@ -324,11 +324,11 @@ Public Class ActivationWizard
 
                 ' If no mail handler can start, the contact page is opened in the browser under
                 ' the Program Files folder instead.
-                System.Diagnostics.Process.Start("mailto:" + strMailTo + "?subject=" + strsubject + "&body=" + str)
+                System.Diagnostics.Process.Start("mailto:" + strMailTo + "?subject=" + strsubject + "&body=" + strBody)
             Catch mailEx As Exception
-                str2 = "http://www.vendor.example/contact"
-                str3 = Environ("PROGRAMFILES")
-                Shell("" & str3 & "\Internet Explorer\iexplore.exe " & str2, AppWinStyle.MaximizedFocus)
+                strContactUrl = "http://www.vendor.example/contact"
+                strProgramFiles = Environ("PROGRAMFILES")
+                Shell("" & strProgramFiles & "\Internet Explorer\iexplore.exe " & strContactUrl, AppWinStyle.MaximizedFocus)
             End Try
         Catch ex As Exception
             LogException(ex, "ActivationWizard.linkSupport_LinkClicked")
@@ -396,16 +396,16 @@ Public Class ActivationWizard
         End Try
     End Sub
     Private Sub clbPackList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles clbPackList.SelectedIndexChanged
-        Dim ind As String
+        Dim sEssentialPackName As String
 
         Try
-            ind = ""
+            sEssentialPackName = ""
 
-            ind = REnginePermitManager.LicenseUtils.gsEssentialPackName
+            sEssentialPackName = REnginePermitManager.LicenseUtils.gsEssentialPackName
 
             ' If nothing is selected, SelectedIndex is -1 and Items throws. That exception is only
             ' logged.
-            If StrComp(clbPackList.Items(clbPackList.SelectedIndex), ind) = 0 Then
+            If StrComp(clbPackList.Items(clbPackList.SelectedIndex), sEssentialPackName) = 0 Then
                 If clbPackList.GetItemChecked(clbPackList.SelectedIndex) = False Then
                     ' The essential pack cannot stay unchecked while selected. Checking it
                     ' re-enables Next through the normal path.

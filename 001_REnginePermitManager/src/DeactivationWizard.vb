@@ -101,7 +101,7 @@ Public Class DeactivationWizard
             ' Attached here rather than by Handles, so F1 help only works once Load has reached
             ' this line. DeactivationWizard_KeyDown receives the same key events first and marks
             ' Escape handled; KeyPreview lets the form see keys from child controls.
-            AddHandler Me.KeyDown, AddressOf ActivationWizard_KeyDown
+            AddHandler Me.KeyDown, AddressOf DeactivationWizard_HelpKeyDown
             ' An empty pack list leaves nothing selected.
             If clbPackList.Items.Count <> 0 Then
                 clbPackList.SelectedIndex = 0
@@ -271,7 +271,7 @@ Public Class DeactivationWizard
         hlpEditor.HelpNamespace = filename
     End Sub
 
-    Private Sub ActivationWizard_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeactivationWizard_HelpKeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         Try
             If e.KeyValue = Keys.F1 Then
                 Me.hlpEditor.SetShowHelp(Me, True)
@@ -282,7 +282,7 @@ Public Class DeactivationWizard
                 btnExit2_Click(sender, e)
             End If
         Catch ex As Exception
-            Utils.LogException(ex, "DeactivationWizard.ActivationWizard_KeyDown")
+            Utils.LogException(ex, "DeactivationWizard.DeactivationWizard_HelpKeyDown")
         End Try
 
     End Sub
@@ -356,7 +356,7 @@ Public Class DeactivationWizard
             Utils.LogException(ex, "DeactivationWizard.DeactivationWizard_Closing")
         End Try
     End Sub
-    Private Sub linkActivate_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkDeactivate.LinkClicked
+    Private Sub linkDeactivate_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkDeactivate.LinkClicked
         Try
             ' The URL is read from the INI settings at click time, not taken from the link text.
             Dim oflnDctvURL As String = _licenseObj.INIManager.OfflineDeactivationUrl
@@ -364,7 +364,7 @@ Public Class DeactivationWizard
             System.Diagnostics.Process.Start(oflnDctvURL)
 
         Catch ex As Exception
-            Utils.LogException(ex, "DeactivationWizard.linkActivate_LinkClicked")
+            Utils.LogException(ex, "DeactivationWizard.linkDeactivate_LinkClicked")
         End Try
     End Sub
 

@@ -1121,7 +1121,7 @@ Public Class DeactivationWizardHandler
         Dim lvar_NotValidatedPack As String()
         Dim count As Integer
         Dim lvarDate As String
-        Dim ch As String = ""
+        Dim strEssentialPack As String = ""
         ' CreateText fails if this folder does not exist. Viewlog has no handler of its own, so
         ' errors reach the caller's Catch.
         Dim FilePath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\" + _licenseObj.AppName + "\License_ViewLog.txt"
@@ -1144,14 +1144,14 @@ Public Class DeactivationWizardHandler
         objStreamWriter.WriteLine("Type: Deactivation")
         ' The serial comes from the last parsed response, not the text box.
         objStreamWriter.WriteLine("Your Serial Key is: " & _ValidateObj.gsSerialKey & vbCrLf)
-        ch = LicenseUtils.gsEssentialPackName
+        strEssentialPack = LicenseUtils.gsEssentialPackName
         ' One line per comma-separated name. The essential pack is written with the
         ' gsEssentialPackName spelling.
         If _ValidRequest <> "" Then
             lvar_NotActivatedPack = _ValidRequest.Split(",")
             For count = 0 To lvar_NotActivatedPack.Length - 1
-                If (StrComp(ch, lvar_NotActivatedPack(count), vbTextCompare) = 0) Then
-                    objStreamWriter.WriteLine(ch + ": " + "Deactivated ")
+                If (StrComp(strEssentialPack, lvar_NotActivatedPack(count), vbTextCompare) = 0) Then
+                    objStreamWriter.WriteLine(strEssentialPack + ": " + "Deactivated ")
                 Else
                     objStreamWriter.WriteLine(lvar_NotActivatedPack(count) + ": " + "Deactivated ")
                 End If
@@ -1161,8 +1161,8 @@ Public Class DeactivationWizardHandler
         If _InvalidRequest <> "" Then
             lvar_NotValidatedPack = _InvalidRequest.Split(",")
             For count = 0 To lvar_NotValidatedPack.Length - 1
-                If (StrComp(ch, lvar_NotValidatedPack(count), vbTextCompare) = 0) Then
-                    objStreamWriter.WriteLine(ch + ": " + "Not Deactivated ")
+                If (StrComp(strEssentialPack, lvar_NotValidatedPack(count), vbTextCompare) = 0) Then
+                    objStreamWriter.WriteLine(strEssentialPack + ": " + "Not Deactivated ")
                 Else
                     objStreamWriter.WriteLine(lvar_NotValidatedPack(count) + ": " + "Not Deactivated ")
                 End If

@@ -101,12 +101,12 @@ Public Class ServerSettings
     ''' </summary>
     Private Function ParseNode(ByRef prmsXmlDoc As XmlDocument, ByRef prmsXpath As String, ByRef prmsAttribute As String)
         Try
-            Dim lsData As XmlNode
+            Dim lXmlNode As XmlNode
 
-            lsData = prmsXmlDoc.DocumentElement.SelectSingleNode(prmsXpath & "/" & prmsAttribute)
-            If (lsData IsNot Nothing) Then
-                If (lsData.FirstChild IsNot Nothing) Then
-                    ParseNode = lsData.FirstChild.Value
+            lXmlNode = prmsXmlDoc.DocumentElement.SelectSingleNode(prmsXpath & "/" & prmsAttribute)
+            If (lXmlNode IsNot Nothing) Then
+                If (lXmlNode.FirstChild IsNot Nothing) Then
+                    ParseNode = lXmlNode.FirstChild.Value
                 Else
                     ParseNode = "NA"
                 End If
